@@ -1,4 +1,4 @@
-Public Class FixerTests
+Public Class Form1Tests
 
     ''' <summary>
     ''' Runs the program's own start on a thread of its own, as its Main does, and closes the
