@@ -20,14 +20,40 @@ Namespace Global.System.Data.OleDb
         Public Sub Close()
             Sqlite.Close()
         End Sub
+
+        Public Function BeginTransaction() As OleDbTransaction
+            Return New OleDbTransaction(Sqlite.BeginTransaction())
+        End Function
+    End Class
+
+    Public Class OleDbTransaction
+        Friend ReadOnly Sqlite As Global.Mono.Data.Sqlite.SqliteTransaction
+
+        Friend Sub New(ByVal transaction As Global.Mono.Data.Sqlite.SqliteTransaction)
+            Sqlite = transaction
+        End Sub
+
+        Public Sub Commit()
+            Sqlite.Commit()
+        End Sub
     End Class
 
     Public Class OleDbCommand
         Private ReadOnly command As Global.Mono.Data.Sqlite.SqliteCommand
 
-        Public Sub New(ByVal commandText As String, ByVal connection As OleDbConnection)
-            command = New Global.Mono.Data.Sqlite.SqliteCommand(commandText, connection.Sqlite)
+        Public Sub New(ByVal commandText As String, ByVal connection As OleDbConnection, ByVal transaction As OleDbTransaction)
+            command = New Global.Mono.Data.Sqlite.SqliteCommand(commandText, connection.Sqlite, transaction.Sqlite)
         End Sub
+
+        Friend Sub New(ByVal command As Global.Mono.Data.Sqlite.SqliteCommand)
+            Me.command = command
+        End Sub
+
+        Public WriteOnly Property Transaction As OleDbTransaction
+            Set(ByVal value As OleDbTransaction)
+                command.Transaction = value.Sqlite
+            End Set
+        End Property
 
         Public Function ExecuteNonQuery() As Integer
             Return command.ExecuteNonQuery()
@@ -40,6 +66,12 @@ Namespace Global.System.Data.OleDb
         Public Sub New(ByVal selectCommandText As String, ByVal selectConnection As OleDbConnection)
             Sqlite = New Global.Mono.Data.Sqlite.SqliteDataAdapter(selectCommandText, selectConnection.Sqlite)
         End Sub
+
+        Public ReadOnly Property SelectCommand As OleDbCommand
+            Get
+                Return New OleDbCommand(Sqlite.SelectCommand)
+            End Get
+        End Property
 
         Public Function Fill(ByVal dataTable As DataTable) As Integer
             Return Sqlite.Fill(dataTable)

@@ -22,7 +22,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub FixerNumbersEachRunOfAYearFromOne()
+    Public Sub FixerNumbersTheRowsOfEachYearFromOne()
         Dim file As String = MakeDatabase("ID integer primary key")
         Using form As Form1 = RunFixer(file)
             Assert.Equal(New Long() {1, 2, 3, 1, 2, 1}, ReadPerNo(file))
@@ -36,19 +36,21 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub FixerLeavesTheResetWhenTheTableHasNoKeyToSaveBy()
+    Public Sub FixerKeepsTheOldNumbersAndTheProgramWhenItFails()
         Dim file As String = MakeDatabase("ID integer")
         RunFixer(file).Dispose()
-        Assert.Equal(New Long() {1, 1, 1, 1, 1, 1}, ReadPerNo(file))
+        Assert.Equal(New Long() {9, 9, 9, 9, 9, 9}, ReadPerNo(file))
+        ' No table to fix: the error ends in the message box, not in an exception on Fixer's thread.
+        RunFixer(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".mdb")).Dispose()
     End Sub
 
-    ''' <summary>Table Persons_NH_03to07 with years A,A,A,B,B,C and wrong Per_No.</summary>
+    ''' <summary>Table Persons_NH_03to07 with years A,B,A,C,B,A and wrong Per_No.</summary>
     Private Shared Function MakeDatabase(ByVal idColumn As String) As String
         Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".mdb")
         Using conn As New SqliteConnection("Data Source=" & file)
             conn.Open()
             Call New SqliteCommand("create table Persons_NH_03to07 (" & idColumn & ", ACDYEAR_NO text, Per_No integer)", conn).ExecuteNonQuery()
-            Dim years As String() = {"A", "A", "A", "B", "B", "C"}
+            Dim years As String() = {"A", "B", "A", "C", "B", "A"}
             For i As Integer = 0 To years.Length - 1
                 Dim insert As New SqliteCommand("insert into Persons_NH_03to07 values (@id, @year, 9)", conn)
                 insert.Parameters.AddWithValue("@id", i + 1)
@@ -59,11 +61,12 @@ Public Class Form1Tests
         Return file
     End Function
 
+    ''' <summary>Per_No by year, each year's numbers from the lowest.</summary>
     Private Shared Function ReadPerNo(ByVal file As String) As Long()
         Dim perNo As New List(Of Long)
         Using conn As New SqliteConnection("Data Source=" & file)
             conn.Open()
-            Dim reader As SqliteDataReader = New SqliteCommand("select Per_No from Persons_NH_03to07 order by ID", conn).ExecuteReader()
+            Dim reader As SqliteDataReader = New SqliteCommand("select Per_No from Persons_NH_03to07 order by ACDYEAR_NO, Per_No", conn).ExecuteReader()
             While reader.Read()
                 perNo.Add(reader.GetInt64(0))
             End While
